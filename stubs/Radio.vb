@@ -87,7 +87,7 @@ Module Radio
                 File.WriteAllBytes(Path.Combine(folder, If(flash Is dataFlash, "dataflash.bin", "programflash.bin")), flash)
                 Return "OK"
         End Select
-        If command(3) = "P"c AndAlso length <> 256 OrElse address + length > flash.Length Then Return "NG"
+        If (command(3) = "P"c AndAlso length <> 256) OrElse address + length > flash.Length Then Return "NG"
         Return BitConverter.ToString(flash, address, length).Replace("-", "")
     End Function
 

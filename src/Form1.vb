@@ -1159,6 +1159,11 @@ Final:
         strRx = sio.SioSendData("AL~DJ-DPX1 ", 100)
         If String.IsNullOrEmpty(strRx) Then
             GoTo Err1
+        ElseIf strRx = "Locked" Then
+            MsgBox("無線機のロックを解除してください")
+            GoTo Err2
+        ElseIf strRx <> "OK" Then
+            GoTo Err1
         End If
 
         ' CSM is written only when the box is non-empty, differs from the radio and the user

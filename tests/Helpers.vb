@@ -25,9 +25,9 @@ Module FormAccess
 
     ''' <summary>
     ''' Runs a handler. A message box that it shows is closed after a few seconds and fails the
-    ''' test.
+    ''' test, unless boxExpected, when a missing one fails it.
     ''' </summary>
-    Sub Click(ByVal f As Form1, ByVal handler As String)
+    Sub Click(ByVal f As Form1, ByVal handler As String, Optional ByVal boxExpected As Boolean = False)
         Dim boxShown As Boolean = False
         Dim closer As New Timer With {.Interval = 3000}
         AddHandler closer.Tick, Sub()
@@ -39,7 +39,7 @@ Module FormAccess
         closer.Start()
         CallPrivate(f, handler, f, EventArgs.Empty)
         closer.Dispose()
-        Assert.False(boxShown, handler + " showed a message box")
+        Assert.True(boxShown = boxExpected, handler + If(boxExpected, " showed no message box", " showed a message box"))
     End Sub
 
     Function Field(ByVal f As Form1, ByVal name As String) As Object
@@ -62,7 +62,7 @@ End Module
 ''' <summary>
 ''' A linked pair of serial ports made by socat, with the radio stand-in answering on one end
 ''' unless withRadio is False. Port is the end that the program opens; the stand-in keeps its
-''' flash in Folder and starts from dataFlash when one is given.
+''' flash in Folder, starts from dataFlash when one is given, and is locked when locked is True.
 ''' </summary>
 Class RadioLink
     Implements IDisposable
@@ -71,7 +71,7 @@ Class RadioLink
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Dim socat, radio As Process
 
-    Sub New(Optional ByVal withRadio As Boolean = True, Optional ByVal dataFlash() As Byte = Nothing)
+    Sub New(Optional ByVal withRadio As Boolean = True, Optional ByVal dataFlash() As Byte = Nothing, Optional ByVal locked As Boolean = False)
         Directory.CreateDirectory(Folder)
         If dataFlash IsNot Nothing Then File.WriteAllBytes(Path.Combine(Folder, "dataflash.bin"), dataFlash)
         socat = Process.Start("socat", "pty,raw,echo=0,link=/dev/ttyUSB40 pty,raw,echo=0,link=" + Port)
@@ -79,7 +79,7 @@ Class RadioLink
             Threading.Thread.Sleep(50)
         Loop
         If withRadio Then
-            Dim start As New ProcessStartInfo("mono", """" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Radio.exe") + """ /dev/ttyUSB40 """ + Folder + """")
+            Dim start As New ProcessStartInfo("mono", """" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Radio.exe") + """ /dev/ttyUSB40 """ + Folder + """" + If(locked, " locked", ""))
             start.UseShellExecute = False
             start.RedirectStandardOutput = True
             radio = Process.Start(start)

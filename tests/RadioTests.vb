@@ -76,6 +76,17 @@ Public Class RadioTests
     End Sub
 
     <Fact>
+    Sub WriteToALockedRadioAsksToUnlockAndWritesNothing()
+        Using link As New RadioLink(locked:=True)
+            Using f = ShowForm()
+                f.cmbCom.SelectedItem = link.Port
+                Click(f, "btWrite_Click", boxExpected:=True)
+            End Using
+            Assert.False(IO.File.Exists(IO.Path.Combine(link.Folder, "dataflash.bin")))
+        End Using
+    End Sub
+
+    <Fact>
     Sub NoAnswerOrNoPortGivesEmptyReply()
         Using link As New RadioLink(withRadio:=False)
             sio.COMM = link.Port

@@ -598,8 +598,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub PutControls()
-        Dim Last_col_X As Integer
-        Dim Last_raw_X As Integer
         Dim Now_col As Integer
         Dim Now_raw As Integer
 
@@ -673,7 +671,6 @@ Partial Public Class Form1
 
         Dim ch As Integer
 
-        ch = dgv.RowCount
         ' The grid is hidden while rows are added, so GridCellEnter1 does not send F4 during the
         ' fill.
         dgv.Visible = False
@@ -1493,7 +1490,6 @@ Final:
     Private Sub MakeSettingsSub(ByVal item_name_x As Integer)
         Dim sysallptr As Integer
         Dim minval As Integer
-        Dim Enable_val As Integer
         Dim Make_val As Integer
         Dim Make_hex As String
 
@@ -1517,8 +1513,6 @@ Final:
     ''' 4 hex digits, byte-swapped.
     ''' </summary>
     Private Sub MakeSettingsSub22(ByVal item_name_x As Integer, ByVal eeprom_order As Integer)
-        Dim Order As Integer = GetOrder(item_name_x)
-
         Dim Now_val As Integer
         Dim Make_hex As String
 
@@ -1793,7 +1787,6 @@ Err:
 
         Dim sFName As String = value
 
-        ary = Nothing
         Try
             Dim linedata As String()
             linedata = System.IO.File.ReadAllLines(sFName, System.Text.Encoding.GetEncoding(enc))

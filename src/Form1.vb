@@ -749,7 +749,7 @@ Partial Public Class Form1
         cmbSettings(GetOrder(item_name.SCR_TYPE)).Items.AddRange(strScrType)
         cmbSettings(GetOrder(item_name.VOX)).Items.AddRange(strVox)
 
-        Dim ary(7) As String
+        Dim ary() As String
 
         'CHILD
         ary = {"親機", "子機"}
@@ -943,7 +943,7 @@ Partial Public Class Form1
     ''' &amp;H1300, ch 3 gives "1330"; ch 50 gives "1620".
     ''' </summary>
     Private Function MakeChAdr(ByVal baseAdr As Long, ByVal ch As Integer) As String
-        MakeChAdr = Hex(Val(baseAdr + &H10 * ch))
+        MakeChAdr = Hex(baseAdr + &H10 * ch)
         Do While MakeChAdr.Length < 4
             MakeChAdr = "0" + MakeChAdr
         Loop
@@ -1780,12 +1780,10 @@ Err:
         Dim ch As Integer
         ' Shift_JIS, matching the save, so Japanese text fields round-trip.
         Const enc = "shift_jis"
-        Dim value As String = SelectOpenFile("X1 files(*.X1)|*.X1")
-        If String.IsNullOrEmpty(value) Then
+        Dim sFName As String = SelectOpenFile("X1 files(*.X1)|*.X1")
+        If String.IsNullOrEmpty(sFName) Then
             Exit Sub
         End If
-
-        Dim sFName As String = value
 
         Try
             Dim linedata As String()
@@ -1850,12 +1848,11 @@ Err:
         Dim ch As Integer
         Const enc = "shift_jis"
 
-        Dim value As String = SelectSaveFile("X1 files(*.X1)|*.X1")
-        If String.IsNullOrEmpty(value) Then
+        Dim sFName As String = SelectSaveFile("X1 files(*.X1)|*.X1")
+        If String.IsNullOrEmpty(sFName) Then
             Exit Sub
         End If
 
-        Dim sFName As String = value
         System.IO.File.WriteAllText(sFName, "START:DPX1" + vbCrLf, System.Text.Encoding.GetEncoding(enc))
 
         ' MakeSettings must run before strSys22 is written on the next line, since it stores UC

@@ -1531,57 +1531,57 @@ Final:
 
     ''' <summary>
     ''' Record layout (bytes): 0 = A6 marker, 1 = channel (1-35), 4-5 = user code, 6-7 = scramble
-    ''' code (both little-endian), 8 = scramble type, 9 = vox. csd holds the user code, pow the
-    ''' scramble code, vox the scramble type and k the vox setting. Any failed check shows every
-    ''' field at index 0.
+    ''' code (both little-endian), 8 = scramble type, 9 = vox. Any failed check shows every field
+    ''' at index 0.
     ''' </summary>
     Private Sub ExpandCh(ByVal ch As Integer)   '0:preset
-        Dim k As Integer
-        Dim uc As Integer
-        Dim csd As Integer
-        Dim pow As Integer
-        Dim vox As Integer
+        Dim marker As Integer
+        Dim chIndex As Integer
+        Dim ucIndex As Integer
+        Dim scrCodeIndex As Integer
+        Dim scrTypeIndex As Integer
+        Dim voxIndex As Integer
 
-        k = CInt("&H" & Mid(strPreset(ch), 1, 2))
-        If k <> &HA6 Then
+        marker = CInt("&H" & Mid(strPreset(ch), 1, 2))
+        If marker <> &HA6 Then
             GoTo Err
         End If
-        uc = CInt("&H" & Mid(strPreset(ch), 3, 2))
+        chIndex = CInt("&H" & Mid(strPreset(ch), 3, 2))
         ' A stored channel of 0 also fails, but the fallback shows arChAssign(0), so the row looks
         ' the same.
-        If uc = 0 OrElse uc > 35 Then
+        If chIndex = 0 OrElse chIndex > 35 Then
             GoTo Err
         End If
-        csd = CInt("&H" & Mid(strPreset(ch), 11, 2) & Mid(strPreset(ch), 9, 2))
-        If csd > 511 Then
+        ucIndex = CInt("&H" & Mid(strPreset(ch), 11, 2) & Mid(strPreset(ch), 9, 2))
+        If ucIndex > 511 Then
             GoTo Err
         End If
-        pow = CInt("&H" & Mid(strPreset(ch), 15, 2) & Mid(strPreset(ch), 13, 2))
-        If pow > 32767 Then
+        scrCodeIndex = CInt("&H" & Mid(strPreset(ch), 15, 2) & Mid(strPreset(ch), 13, 2))
+        If scrCodeIndex > 32767 Then
             GoTo Err
         End If
-        vox = CInt("&H" & Mid(strPreset(ch), 17, 2))
-        If vox > 15 Then
+        scrTypeIndex = CInt("&H" & Mid(strPreset(ch), 17, 2))
+        If scrTypeIndex > 15 Then
             GoTo Err
         End If
-        k = CInt("&H" & Mid(strPreset(ch), 19, 2))
-        If k > 3 Then
+        voxIndex = CInt("&H" & Mid(strPreset(ch), 19, 2))
+        If voxIndex > 3 Then
             GoTo Err
         End If
 
         If ch = 0 Then
             ' The combo list has no "none" entry, so stored channel 1 is index 0.
-            cmbSettings(GetOrder(item_name.NOW_CH)).SelectedIndex = uc - 1
-            cmbSettings(GetOrder(item_name.UC)).SelectedIndex = csd
-            cmbSettings(GetOrder(item_name.SCR_CODE)).SelectedIndex = pow
-            cmbSettings(GetOrder(item_name.SCR_TYPE)).SelectedIndex = vox
-            cmbSettings(GetOrder(item_name.VOX)).SelectedIndex = k
+            cmbSettings(GetOrder(item_name.NOW_CH)).SelectedIndex = chIndex - 1
+            cmbSettings(GetOrder(item_name.UC)).SelectedIndex = ucIndex
+            cmbSettings(GetOrder(item_name.SCR_CODE)).SelectedIndex = scrCodeIndex
+            cmbSettings(GetOrder(item_name.SCR_TYPE)).SelectedIndex = scrTypeIndex
+            cmbSettings(GetOrder(item_name.VOX)).SelectedIndex = voxIndex
         Else
-            dgv(0, ch - 1).Value = arChAssign(uc)
-            dgv(1, ch - 1).Value = strUC(csd)
-            dgv(2, ch - 1).Value = strScrCode(pow)
-            dgv(3, ch - 1).Value = strScrType(vox)
-            dgv(4, ch - 1).Value = strVox(k)
+            dgv(0, ch - 1).Value = arChAssign(chIndex)
+            dgv(1, ch - 1).Value = strUC(ucIndex)
+            dgv(2, ch - 1).Value = strScrCode(scrCodeIndex)
+            dgv(3, ch - 1).Value = strScrType(scrTypeIndex)
+            dgv(4, ch - 1).Value = strVox(voxIndex)
 
         End If
         Exit Sub

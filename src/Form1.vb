@@ -185,8 +185,7 @@ Partial Public Class Form1
         HS_VOL_VOICE
     End Enum
     ''' <summary>
-    ''' Grid column positions in dgv, matching the dgv(column, row) indexes used by ExpandCh and
-    ''' MakeCh.
+    ''' Grid column positions in dgv, by which ExpandCh and MakeCh reach each cell.
     ''' </summary>
     Public Enum cell
         chNumber=0
@@ -1577,11 +1576,11 @@ Final:
             cmbSettings(GetOrder(item_name.SCR_TYPE)).SelectedIndex = scrTypeIndex
             cmbSettings(GetOrder(item_name.VOX)).SelectedIndex = voxIndex
         Else
-            dgv(0, ch - 1).Value = arChAssign(chIndex)
-            dgv(1, ch - 1).Value = strUC(ucIndex)
-            dgv(2, ch - 1).Value = strScrCode(scrCodeIndex)
-            dgv(3, ch - 1).Value = strScrType(scrTypeIndex)
-            dgv(4, ch - 1).Value = strVox(voxIndex)
+            dgv(cell.chNumber, ch - 1).Value = arChAssign(chIndex)
+            dgv(cell.uc, ch - 1).Value = strUC(ucIndex)
+            dgv(cell.scrCode, ch - 1).Value = strScrCode(scrCodeIndex)
+            dgv(cell.scrType, ch - 1).Value = strScrType(scrTypeIndex)
+            dgv(cell.vox, ch - 1).Value = strVox(voxIndex)
 
         End If
         Exit Sub
@@ -1594,11 +1593,11 @@ Err:
             cmbSettings(GetOrder(item_name.SCR_TYPE)).SelectedIndex = 0
             cmbSettings(GetOrder(item_name.VOX)).SelectedIndex = 0
         Else
-            dgv(0, ch - 1).Value = arChAssign(0)
-            dgv(1, ch - 1).Value = strUC(0)
-            dgv(2, ch - 1).Value = strScrCode(0)
-            dgv(3, ch - 1).Value = strScrType(0)
-            dgv(4, ch - 1).Value = strVox(0)
+            dgv(cell.chNumber, ch - 1).Value = arChAssign(0)
+            dgv(cell.uc, ch - 1).Value = strUC(0)
+            dgv(cell.scrCode, ch - 1).Value = strScrCode(0)
+            dgv(cell.scrType, ch - 1).Value = strScrType(0)
+            dgv(cell.vox, ch - 1).Value = strVox(0)
         End If
     End Sub
 
@@ -1647,7 +1646,7 @@ Err:
             ' Grid rows store display text, so each field is found by matching the text back to
             ' its list index. With no match, the old characters stay.
             For t As Integer = 0 To arChAssign.Length - 1
-                If dgv(0, ch - 1).Value = arChAssign(t) Then
+                If dgv(cell.chNumber, ch - 1).Value = arChAssign(t) Then
                     MakeCh = Hex(t)
                     Do While Len(MakeCh) < 2
                         MakeCh = "0" & MakeCh
@@ -1657,7 +1656,7 @@ Err:
                 End If
             Next
             For t As Integer = 0 To strUC.Length - 1
-                If dgv(1, ch - 1).Value = strUC(t) Then
+                If dgv(cell.uc, ch - 1).Value = strUC(t) Then
                     MakeCh = Hex(t)
                     Do While Len(MakeCh) < 4
                         MakeCh = "0" & MakeCh
@@ -1669,7 +1668,7 @@ Err:
             Next
 
             For t As Integer = 0 To strScrCode.Length - 1
-                If dgv(2, ch - 1).Value = strScrCode(t) Then
+                If dgv(cell.scrCode, ch - 1).Value = strScrCode(t) Then
                     MakeCh = Hex(t)
                     Do While Len(MakeCh) < 4
                         MakeCh = "0" & MakeCh
@@ -1681,7 +1680,7 @@ Err:
             Next
 
             For t As Integer = 0 To strScrType.Length - 1
-                If dgv(3, ch - 1).Value = strScrType(t) Then
+                If dgv(cell.scrType, ch - 1).Value = strScrType(t) Then
                     MakeCh = Hex(t)
                     Do While Len(MakeCh) < 2
                         MakeCh = "0" & MakeCh
@@ -1692,7 +1691,7 @@ Err:
             Next
 
             For t As Integer = 0 To strVox.Length - 1
-                If dgv(4, ch - 1).Value = strVox(t) Then
+                If dgv(cell.vox, ch - 1).Value = strVox(t) Then
                     MakeCh = Hex(t)
                     Do While Len(MakeCh) < 2
                         MakeCh = "0" & MakeCh

@@ -600,53 +600,53 @@ Partial Public Class Form1
         Dim Now_col As Integer
         Dim Now_raw As Integer
 
-        For item_name_x As Integer = 0 To arSettingsLabel.GetLength(0) - 1
+        For order As Integer = 0 To arSettingsLabel.GetLength(0) - 1
 
-            cmbSettings(item_name_x) = New ComboBox
-            chkSettings(item_name_x) = New System.Windows.Forms.CheckBox
-            lblSettings(item_name_x) = New System.Windows.Forms.Label
+            cmbSettings(order) = New ComboBox
+            chkSettings(order) = New System.Windows.Forms.CheckBox
+            lblSettings(order) = New System.Windows.Forms.Label
 
-            If item_name_x < arSettingsLabel.GetLength(0) Then
+            If order < arSettingsLabel.GetLength(0) Then
 
-                If item_name_x < 13 Then
-                    Now_col = item_name_x
-                    Now_raw = item_name_x + 1
-                ElseIf item_name_x < 45 Then
-                    Now_col = item_name_x + 11
-                    Now_raw = item_name_x - 12
-                ElseIf item_name_x < 49 Then
-                    Now_col = item_name_x + 19
+                If order < 13 Then
+                    Now_col = order
+                    Now_raw = order + 1
+                ElseIf order < 45 Then
+                    Now_col = order + 11
+                    Now_raw = order - 12
+                ElseIf order < 49 Then
+                    Now_col = order + 19
                 Else
-                    Now_col = item_name_x + 31
+                    Now_col = order + 31
                 End If
 
-                With chkSettings(item_name_x)
+                With chkSettings(order)
                     .Font = New System.Drawing.Font("ＭＳ ゴシック", 9, FontStyle.Regular, GraphicsUnit.Point, CType(128, Byte))
-                    .Text = Now_raw & "." & arSettingsLabel(item_name_x, 1)
+                    .Text = Now_raw & "." & arSettingsLabel(order, 1)
                     .Size = New System.Drawing.Size(120, 20)
                     ' The checkbox and label share one spot; RefreshControls makes only one of
                     ' them visible.
-                    .Location = New System.Drawing.Point(20 + (chkSettings(item_name_x).Size.Width + 10) * (Now_col Mod 8), 15 + (Now_col \ 8) * 50)
+                    .Location = New System.Drawing.Point(20 + (chkSettings(order).Size.Width + 10) * (Now_col Mod 8), 15 + (Now_col \ 8) * 50)
                     .TabStop = False
                     .Checked = True
                 End With
 
-                With lblSettings(item_name_x)
+                With lblSettings(order)
                     .Font = New System.Drawing.Font("ＭＳ ゴシック", 9, FontStyle.Regular, GraphicsUnit.Point, CType(128, Byte))
-                    .Text = arSettingsLabel(item_name_x, 1)
+                    .Text = arSettingsLabel(order, 1)
                     .Size = New System.Drawing.Size(120, 20)
-                    .Location = New System.Drawing.Point(20 + (lblSettings(item_name_x).Size.Width + 10) * (Now_col Mod 8), 15 + (Now_col \ 8) * 50)
+                    .Location = New System.Drawing.Point(20 + (lblSettings(order).Size.Width + 10) * (Now_col Mod 8), 15 + (Now_col \ 8) * 50)
                     .TabStop = False
                 End With
 
-                With cmbSettings(item_name_x)
+                With cmbSettings(order)
                     .Font = New System.Drawing.Font("ＭＳ ゴシック", 9, FontStyle.Regular, GraphicsUnit.Point, CType(128, Byte))
                     .Size = New System.Drawing.Size(120, 20)
                     .Text = ""
-                    .Location = New System.Drawing.Point(20 + (cmbSettings(item_name_x).Size.Width + 10) * (Now_col Mod 8), 35 + (Now_col \ 8) * 50)
+                    .Location = New System.Drawing.Point(20 + (cmbSettings(order).Size.Width + 10) * (Now_col Mod 8), 35 + (Now_col \ 8) * 50)
                     .TabStop = False
                     .DropDownStyle = ComboBoxStyle.DropDownList
-                    If arSettingsLabel(item_name_x, 2) = 9999 Then 'PLAY_LIST
+                    If arSettingsLabel(order, 2) = 9999 Then 'PLAY_LIST
                         .Visible = False
                     End If
                 End With
@@ -655,10 +655,10 @@ Partial Public Class Form1
 
             ' A control has one parent, so the second Add moves the combo off TabCH; it ends up on
             ' TabSettings.
-            TabCH.Controls.Add(cmbSettings(item_name_x))
-            TabSettings.Controls.Add(cmbSettings(item_name_x))
-            TabSettings.Controls.Add(chkSettings(item_name_x))
-            TabSettings.Controls.Add(lblSettings(item_name_x))
+            TabCH.Controls.Add(cmbSettings(order))
+            TabSettings.Controls.Add(cmbSettings(order))
+            TabSettings.Controls.Add(chkSettings(order))
+            TabSettings.Controls.Add(lblSettings(order))
 
         Next
     End Sub
@@ -684,14 +684,14 @@ Partial Public Class Form1
         dgv.Visible = True
 
         strPreset(0) = arPresetDef(0)
-        For ch = 0 To arSettingsLabel.GetLength(0) - 1
+        For order As Integer = 0 To arSettingsLabel.GetLength(0) - 1
 
-            If arSettingsLabel(ch, 3) = hidesettings.HS_NON Then
-                lblSettings(ch).Visible = True
-                chkSettings(ch).Visible = False
+            If arSettingsLabel(order, 3) = hidesettings.HS_NON Then
+                lblSettings(order).Visible = True
+                chkSettings(order).Visible = False
             Else
-                lblSettings(ch).Visible = False
-                chkSettings(ch).Visible = True
+                lblSettings(order).Visible = False
+                chkSettings(order).Visible = True
             End If
 
         Next
@@ -738,9 +738,9 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub InitSetmodeCombobox()
 
-        For item_name_x As Integer = 0 To arSettingsLabel.GetLength(0) - 1
-            cmbSettings(item_name_x).BeginUpdate()
-            cmbSettings(item_name_x).Items.Clear()
+        For order As Integer = 0 To arSettingsLabel.GetLength(0) - 1
+            cmbSettings(order).BeginUpdate()
+            cmbSettings(order).Items.Clear()
         Next
 
         cmbSettings(GetOrder(item_name.UC)).Items.AddRange(strUC)
@@ -919,8 +919,8 @@ Partial Public Class Form1
         Next
 
         ' Pairs with the BeginUpdate loop above; every combo must get both calls.
-        For item_name_x As Integer = 0 To arSettingsLabel.GetLength(0) - 1
-            cmbSettings(item_name_x).EndUpdate()
+        For order As Integer = 0 To arSettingsLabel.GetLength(0) - 1
+            cmbSettings(order).EndUpdate()
         Next
     End Sub
 
@@ -1317,8 +1317,8 @@ Final:
         If tmp_val > 32767 Then tmp_val = 0
         cmbSettings(GetOrder(item_name.SCR_CODE)).SelectedIndex = tmp_val
 
-        For item_name_x As Integer = 0 To arSettingsLabel.GetLength(0) - 1
-            ExpandSettingsSub(arSettingsLabel(item_name_x, 0))
+        For order As Integer = 0 To arSettingsLabel.GetLength(0) - 1
+            ExpandSettingsSub(arSettingsLabel(order, 0))
         Next
     End Sub
 
@@ -1358,16 +1358,16 @@ Final:
 
         Dim hide_array_pos As Integer
 
-        For item_name_x = 0 To arSettingsLabel.GetLength(0) - 1
-            hide_array_pos = arSettingsLabel(item_name_x, 3)
+        For order = 0 To arSettingsLabel.GetLength(0) - 1
+            hide_array_pos = arSettingsLabel(order, 3)
 
             If hide_array_pos <> hidesettings.HS_NON Then
                 ' Byte n is characters 2n+1 to 2n+2 (Mid is 1-based); index 10 is characters
                 ' 21-22.
                 If Mid(strHideSetmode, hide_array_pos * 2 + 1, 2) = "A5" Then
-                    chkSettings(GetOrder(arSettingsLabel(item_name_x, 0))).Checked = False
+                    chkSettings(GetOrder(arSettingsLabel(order, 0))).Checked = False
                 Else
-                    chkSettings(GetOrder(arSettingsLabel(item_name_x, 0))).Checked = True
+                    chkSettings(GetOrder(arSettingsLabel(order, 0))).Checked = True
                 End If
             End If
         Next
@@ -1417,8 +1417,8 @@ Final:
         MakeSettingsSub22(GetOrder(item_name.UC), 2)
         MakeSettingsSub22(GetOrder(item_name.SCR_CODE), 3)
 
-        For item_name_x As Integer = 0 To arSettingsLabel.GetLength(0) - 1
-            MakeSettingsSub(arSettingsLabel(item_name_x, 0))
+        For order As Integer = 0 To arSettingsLabel.GetLength(0) - 1
+            MakeSettingsSub(arSettingsLabel(order, 0))
         Next
 
         strSys = Mid(strSysAll, 1, 128)
@@ -1440,11 +1440,11 @@ Final:
             strHideSetmode = strHideSetmode + "F"
         Loop
 
-        For item_name_x = 0 To arSettingsLabel.GetLength(0) - 1
-            hide_array_pos = arSettingsLabel(item_name_x, 3)
+        For order = 0 To arSettingsLabel.GetLength(0) - 1
+            hide_array_pos = arSettingsLabel(order, 3)
 
             If hide_array_pos <> hidesettings.HS_NON Then
-                If chkSettings(GetOrder(arSettingsLabel(item_name_x, 0))).Checked = False Then
+                If chkSettings(GetOrder(arSettingsLabel(order, 0))).Checked = False Then
                     Mid(strHideSetmode, hide_array_pos * 2 + 1, 2) = "A5"
                 End If
             End If
@@ -1511,11 +1511,11 @@ Final:
     ''' Callers pass a row index from GetOrder, which picks the combo directly. Writes the index as
     ''' 4 hex digits, byte-swapped.
     ''' </summary>
-    Private Sub MakeSettingsSub22(ByVal item_name_x As Integer, ByVal eeprom_order As Integer)
+    Private Sub MakeSettingsSub22(ByVal order As Integer, ByVal eeprom_order As Integer)
         Dim Now_val As Integer
         Dim Make_hex As String
 
-        Now_val = cmbSettings(item_name_x).SelectedIndex
+        Now_val = cmbSettings(order).SelectedIndex
 
         Make_hex = Hex(Now_val)
         Do While Len(Make_hex) < 4

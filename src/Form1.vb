@@ -703,8 +703,8 @@ Partial Public Class Form1
     ''' code is set.
     ''' </summary>
     Private Sub cmb_Changed(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim couse As ComboBox = TryCast(sender, ComboBox)
-        If couse IsNot Nothing Then
+        Dim cmb As ComboBox = TryCast(sender, ComboBox)
+        If cmb IsNot Nothing Then
 
             If cmbSettings(GetOrder(item_name.CUSTOMER_MODE)).SelectedIndex > 0 Then
                 chkSettings(GetOrder(item_name.CUSTOMER_MODE)).ForeColor = Color.Red
@@ -1379,7 +1379,7 @@ Final:
     ''' </summary>
     Private Sub ExpandSettingsSub(ByVal item_name_x As Integer)
         Dim minval As Integer
-        Dim Enable_val As Integer
+        Dim Stored_val As Integer
 
         Dim Order As Integer = GetOrder(item_name_x)
 
@@ -1390,7 +1390,7 @@ Final:
 
 
         ' Offset 14 is characters 29-30 of strSysAll.
-        Enable_val = CInt("&H" & Mid(strSysAll, sysallptr * 2 + 1, 2))
+        Stored_val = CInt("&H" & Mid(strSysAll, sysallptr * 2 + 1, 2))
         minval = CInt("&H" & Mid(strMinAll, sysallptr * 2 + 1, 2))
 
         Dim cmbmaxcnt As Integer
@@ -1398,11 +1398,11 @@ Final:
 
         ' A value past the list end is replaced in strSysAll by the default byte. For example, 5
         ' items, minimum 00 and stored 07 fall back to the strSysAllX1 byte.
-        If cmbmaxcnt <= Enable_val - minval Then
+        If cmbmaxcnt <= Stored_val - minval Then
             Mid(strSysAll, sysallptr * 2 + 1, 2) = Mid(strSysAllX1, sysallptr * 2 + 1, 2)
-            Enable_val = CInt("&H" & Mid(strSysAll, sysallptr * 2 + 1, 2))
+            Stored_val = CInt("&H" & Mid(strSysAll, sysallptr * 2 + 1, 2))
         End If
-        cmbSettings(Order).SelectedIndex = Enable_val - minval
+        cmbSettings(Order).SelectedIndex = Stored_val - minval
     End Sub
 #Region "設定生成"
     ''' <summary>
@@ -1971,7 +1971,7 @@ Err:
     ''' The editing control is reused between cells. Removing before adding keeps exactly one
     ''' DropDownClosed handler on it.
     ''' </summary>
-    Private Sub DataGridView1_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) _
+    Private Sub dgv_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) _
         Handles dgv.EditingControlShowing
 
         Dim cmb As DataGridViewComboBoxEditingControl = TryCast(e.Control, DataGridViewComboBoxEditingControl)

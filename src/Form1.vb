@@ -575,7 +575,6 @@ Partial Public Class Form1
     Private Sub dgv_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles dgv.CellMouseEnter
         If Regex.IsMatch(txtDistributor.Text, "^データ作成ツール$") Then
             If e.ColumnIndex >= 0 And e.RowIndex >= 0 Then
-                Dim dgv As DataGridView = DirectCast(sender, DataGridView)
                 dgv(e.ColumnIndex, e.RowIndex).Style.BackColor = Color.Red
                 dgv(e.ColumnIndex, e.RowIndex).Style.SelectionBackColor = Color.Blue
 
